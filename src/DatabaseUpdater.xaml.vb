@@ -18,13 +18,13 @@ Imports System.Windows.Media.Animation
 ''' </summary>
 Public Class DatabaseUpdater
 
-    Private Const FTPusername As String = ""
-    Private Const FTPpassword As String = ""
-    Private Const ConnectionString As String = ""
-    Private Const RemoteTarget As String = ""
+    Private Shared ReadOnly FTPusername As String = ConfigurationManager.AppSettings("FTPusername")
+    Private Shared ReadOnly FTPpassword As String = ConfigurationManager.AppSettings("FTPpassword")
+    Private Shared ReadOnly ConnectionString As String = ConfigurationManager.ConnectionStrings("SolbeVioFirmware").ConnectionString
+    Private Shared ReadOnly RemoteTarget As String = ConfigurationManager.AppSettings("RemoteTarget")
 
     ''' <summary>
-    ''' Built once from the constants and shared by every FTP request.
+    ''' Built once from the settings above and shared by every FTP request.
     ''' </summary>
     Private Shared netCredentials As New NetworkCredential(FTPusername, FTPpassword)
 
@@ -205,7 +205,7 @@ Public Class DatabaseUpdater
             Dim Notes As String = New TextRange(NotesField.Document.ContentStart, NotesField.Document.ContentEnd).Text
 
             ' An empty listing makes the check below try to create the device folder.
-            Dim dirList As List(Of String) = Await LoadFTPFolder("")
+            Dim dirList As List(Of String) = Await LoadFTPFolder(RemoteTarget)
 
             Try
                 If Not dirList.Contains(SelectedDevice.FriendlyName) Then

@@ -20,6 +20,8 @@ Class MainWindow
 
         ' Load settings and get devices connected
         DeviceScanner.LoadSettings("Scripts/ScriptConfig.xml")
+        WizardFactory.InitializeCreator("commandvalve", New GenericWindowsFormsCreator(Of CommandValveForm))
+        WizardFactory.InitializeCreator("standardprocedure", New GenericWPFWizardCreator(Of StandardProcedure))
         DoSearch()
 
         ' Attach the disconnect event
@@ -64,6 +66,12 @@ Class MainWindow
 
     ' Handles starting a new wizard
     Private Sub OnWizardStart(sender As Object, e As RoutedEventArgs)
+        Dim selDevice As DeviceInformation = selectDevice.SelectedItem
+        Dim wizardName As String = selDevice?.Metadata.Settings.Attribute("WizardName")?.Value
+        If wizardName IsNot Nothing AndAlso WizardFactory.HasWizard(wizardName) Then
+            WizardFactory.CreateWizard(wizardName, selDevice.Metadata.Settings, Me)
+            Return
+        End If
         WizardFactory.CreateWizard("commandvalve", DeviceScanner.Metadata("Capacitance Manometer"), Me)
     End Sub
 

@@ -30,6 +30,10 @@ Public Class StandardProcedure
     Public Sub InitializeWizard(wizardArgs As Object) Implements IWizard.InitializeWizard
         Dim elem As XElement = wizardArgs
         deviceName = elem.Attribute("FriendlyName").Value
+        bootloaderScript = elem.Attribute("BootloaderScript")?.Value
+        fullUploadScript = elem.Attribute("FullUploadScript")?.Value
+        bootloaderFile = elem.Attribute("BootloaderFile")?.Value
+        applicationFile = elem.Attribute("MainAppFile")?.Value
     End Sub
 
     Private Sub UpdateSN()

@@ -36,13 +36,14 @@ Public Class StreamPipe
                                   End If
                               End While
 
-                              ' One more read after cancellation picks up output written just
-                              ' before the stop.
+                              ' Reading on to the end after cancellation picks up output written
+                              ' just before the stop.
                               length = Source.Read(buffer, 0, BufferSize)
 
-                              If length > 0 Then
+                              While length > 0
                                   Destination.Write(buffer, 0, length)
-                              End If
+                                  length = Source.Read(buffer, 0, BufferSize)
+                              End While
                           End Sub)
     End Sub
 

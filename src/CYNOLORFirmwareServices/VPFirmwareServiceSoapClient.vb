@@ -19,7 +19,7 @@ Namespace CYNOLORFirmwareServices
         End Sub
 
         Private Shared Function ConfiguredAddress() As Uri
-            Dim client As ClientSection = System.Configuration.ConfigurationManager.GetSection("system.serviceModel/client")
+            Dim client As ClientSection = ConfigurationManager.GetSection("system.serviceModel/client")
             Return client.Endpoints.Cast(Of ChannelEndpointElement).First(Function(endpoint) endpoint.Name = "FirmwareServiceSoap").Address
         End Function
 

@@ -1,0 +1,49 @@
+Imports System.Threading
+Imports Xunit
+
+''' <summary>
+''' The command valve wizard, made directly (its creator needs a WPF parent window), with the stand-in
+''' valve on a serial port of this machine. It needs a display: run under Xvfb.
+''' </summary>
+Public Class CommandValveFormTests
+    <Fact>
+    Public Sub ValveTypeSetsThePNumberOfVitonTypesOnly()
+        Using form As New CommandValveForm
+            For Each valveType As String In form.ComboBox1.Items
+                form.ComboBox1.SelectedItem = valveType
+                If valveType.EndsWith("Viton") Then
+                    Assert.Matches("^\d+$", form.PNumber_TextBox.Text)
+                Else
+                    Assert.Equal("", form.PNumber_TextBox.Text)
+                End If
+            Next
+            form.ComboBox1.SelectedItem = "KF-40 Viton"
+            Assert.Equal("388", form.PNumber_TextBox.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ConfigureWritesLotAndPNumberThroughAPowerCycleThenVerifies()
+        Using valve As New StandInDevice("/dev/ttyUSB0", "CYNOLOR VALVE", "3.1.4"),
+              form As New CommandValveForm
+            form.Show()
+            form.TextBox1.Text = "L20261216"
+            form.ComboBox1.SelectedItem = "KF-25 Viton"
+            ' Does what the operator does on the form's prompts: takes the valve's power away, then
+            ' gives it back.
+            Dim powerCycle = Task.Run(Sub()
+                                        SpinWait.SpinUntil(Function() form.Configure_Button.Text = "Disconnect Valve Power.")
+                                        valve.PowerOff()
+                                        SpinWait.SpinUntil(Function() form.Configure_Button.Text = "Connect Valve Power.")
+                                        valve.PowerOn()
+                                    End Sub)
+
+            form.ConfigureCommandValve()
+
+            Assert.True(powerCycle.IsCompleted)
+            Assert.Equal({"L20261216", "389"}, {form.Label7.Text, form.Label11.Text})
+            Assert.Equal({"L20261216", "389", "3.1.4"}, {form.SN_TextBox.Text, form.PN_TextBox.Text, form.Firmware_TextBox.Text})
+            Assert.Equal("Connected on /dev/ttyUSB0", form.Label12.Text)
+        End Using
+    End Sub
+End Class
