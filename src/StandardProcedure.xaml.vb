@@ -52,6 +52,7 @@ Public Class StandardProcedure
                     prt.WriteLine("sn")
                     Dim actsn As UInt32
                     Dim readStr As String = prt.ReadLine()
+                    prt.Close()
                     If (UInt32.TryParse(readStr, actsn)) Then
                         If (actsn = newsn) Then
                             MsgBox("Your device was successfully configured.")
