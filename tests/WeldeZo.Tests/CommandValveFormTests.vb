@@ -29,10 +29,11 @@ Public Class CommandValveFormTests
             form.Show()
             form.TextBox1.Text = "L20261216"
             form.ComboBox1.SelectedItem = "KF-25 Viton"
-            ' Does what the operator does on the form's prompts: takes the valve's power away, then
-            ' gives it back.
+            ' Does what the operator does on the form's prompts, a moment after each: takes the
+            ' valve's power away, then gives it back.
             Dim powerCycle = Task.Run(Sub()
                                         SpinWait.SpinUntil(Function() form.Configure_Button.Text = "Disconnect Valve Power.")
+                                        Thread.Sleep(500)
                                         valve.PowerOff()
                                         SpinWait.SpinUntil(Function() form.Configure_Button.Text = "Connect Valve Power.")
                                         valve.PowerOn()

@@ -34,6 +34,20 @@ Public Class DeviceScannerTests
     End Function
 
     <Fact>
+    Public Sub OpenPortTalksToTheDeviceAsProgramSerialNumberDoes()
+        Using manometer As New StandInDevice("/dev/ttyUSB0", "CYNOLOR CAPMAN", "2.10.3")
+            Dim found As New DeviceInformation(DeviceScanner.Metadata("Capacitance Manometer"), "/dev/ttyUSB0", "2.10.3")
+            Using port = DeviceScanner.OpenPort(found)
+                Assert.Equal(115200, port.BaudRate)
+                port.WriteLine("setsn 4021")
+                port.ReadLine()
+                port.WriteLine("sn")
+                Assert.Equal("4021", port.ReadLine())
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub RemoveDeviceRaisesDisconnectedOnlyForAListedDevice()
         Dim listed As New DeviceInformation(DeviceScanner.Metadata("Capacitance Manometer"), "/dev/ttyUSB0", "1.0.0")
         Dim disconnected As New List(Of DeviceInformation)
