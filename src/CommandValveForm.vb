@@ -4,26 +4,28 @@ Public Class CommandValveForm
     Implements IWizard
 
     Private Sub Upload_Button_Click(sender As Object, e As EventArgs) Handles Upload_Button.Click
-        Dim p As New Process
-        p.EnableRaisingEvents = True
-        p.StartInfo.FileName = "cmdvalveflashprog.bat"
-        ' WaitForExit keeps the form frozen until the batch file ends. The file is found relative
-        ' to the working directory.
-        p.Start()
-        p.WaitForExit()
+        Using p As New Process
+            p.EnableRaisingEvents = True
+            p.StartInfo.FileName = "cmdvalveflashprog.bat"
+            ' WaitForExit keeps the form frozen until the batch file ends. The file is found relative
+            ' to the working directory.
+            p.Start()
+            p.WaitForExit()
+        End Using
     End Sub
 
     Private Sub Upload_Firmware_Button_Click(sender As Object, e As EventArgs) Handles Upload_Firmware_Button.Click
-        Dim p As New Process
-        p.EnableRaisingEvents = True
-        p.StartInfo.FileName = "cmdvalveuploadfirmware.bat"
-        p.Start()
-        p.WaitForExit()
+        Using p As New Process
+            p.EnableRaisingEvents = True
+            p.StartInfo.FileName = "cmdvalveuploadfirmware.bat"
+            p.Start()
+            p.WaitForExit()
+        End Using
     End Sub
 
     ''' <summary>
     ''' Configuring needs a power cycle, so this blocks the UI until the valve has dropped off the
-    ''' port and come back.
+    ''' port and come back, or has not come back within 30 seconds.
     ''' </summary>
     Private Sub Configure_Button_Click(sender As Object, e As EventArgs) Handles Configure_Button.Click
         ConfigureCommandValve()
@@ -93,24 +95,38 @@ Public Class CommandValveForm
         Configure_Button.BackColor = Color.PaleGreen
         Refresh()
 
-        ' Waits for the valve to answer again on the same port name. Neither loop has a timeout.
-        While (ValveConnected = False)
+        ' Waits for the valve to answer again on the same port name, for 30 seconds at most: a valve
+        ' that is not repowered, or comes back on another port, ends the configuration.
+        Dim deadline = Date.Now.AddSeconds(30)
+        While (ValveConnected = False AndAlso Date.Now < deadline)
             TestValveConnection()
         End While
+
+        If (Not ValveConnected) Then
+            Configure_Button.BackColor = Color.PeachPuff
+            Configure_Button.Text = "CONFIGURE"
+            MsgBox("The valve did not answer after its power was connected. Please configure it again.")
+            Exit Sub
+        End If
 
         SerialPort1.PortName = CommandValvePort
         SerialPort1.Open()
 
         ' Reads come back in the order the commands were written, one line per command.
-        SerialPort1.Write("sn" & vbCr)
-        Label7.Text = SerialPort1.ReadLine()
+        Try
+            SerialPort1.Write("sn" & vbCr)
+            Label7.Text = SerialPort1.ReadLine()
 
-        SerialPort1.Write("pn" & vbCr)
-        Label11.Text = SerialPort1.ReadLine()
-
-        SerialPort1.Close()
-        Configure_Button.BackColor = Color.PeachPuff
-        Configure_Button.Text = "CONFIGURE"
+            SerialPort1.Write("pn" & vbCr)
+            Label11.Text = SerialPort1.ReadLine()
+        Catch ex As TimeoutException
+            MsgBox("The valve did not answer. Please configure it again.")
+            Exit Sub
+        Finally
+            SerialPort1.Close()
+            Configure_Button.BackColor = Color.PeachPuff
+            Configure_Button.Text = "CONFIGURE"
+        End Try
 
         Verify_Button_Click(Me, Nothing)
     End Sub
@@ -197,16 +213,20 @@ Public Class CommandValveForm
         isConnected = ConnectToValve()
 
         If (isConnected) Then
-            SerialPort1.Write("sn" & vbCr)
-            SN_TextBox.Text = SerialPort1.ReadLine()
+            Try
+                SerialPort1.Write("sn" & vbCr)
+                SN_TextBox.Text = SerialPort1.ReadLine()
 
-            SerialPort1.Write("pn" & vbCr)
-            PN_TextBox.Text = SerialPort1.ReadLine()
+                SerialPort1.Write("pn" & vbCr)
+                PN_TextBox.Text = SerialPort1.ReadLine()
 
-            SerialPort1.Write("version" & vbCr)
-            Firmware_TextBox.Text = SerialPort1.ReadLine()
-
-            SerialPort1.Close()
+                SerialPort1.Write("version" & vbCr)
+                Firmware_TextBox.Text = SerialPort1.ReadLine()
+            Catch ex As TimeoutException
+                MsgBox("The valve did not answer.")
+            Finally
+                SerialPort1.Close()
+            End Try
         Else
             MsgBox("No valve connected.")
         End If

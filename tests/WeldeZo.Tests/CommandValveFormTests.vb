@@ -47,4 +47,31 @@ Public Class CommandValveFormTests
             Assert.Equal("Connected on /dev/ttyUSB0", form.Label12.Text)
         End Using
     End Sub
+
+    <Fact>
+    Public Sub ConfigureGivesUpOnAValveThatIsNotRepowered()
+        Using valve As New StandInDevice("/dev/ttyUSB0", "CYNOLOR VALVE", "3.1.4"),
+              form As New CommandValveForm
+            form.Show()
+            ' The operator takes the valve's power away and never gives it back, then closes the
+            ' message that the form shows. A form still waiting after 90 seconds gets the power back.
+            Dim messageShown As Boolean
+            Dim powerOff = Task.Run(Sub()
+                                      SpinWait.SpinUntil(Function() form.Configure_Button.Text = "Disconnect Valve Power.")
+                                      valve.PowerOff()
+                                      messageShown = SpinWait.SpinUntil(Function() System.Windows.Forms.Application.OpenForms.Count > 1, 90000)
+                                      If messageShown Then
+                                          form.Invoke(Sub() System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form).First(Function(f) f IsNot form).Close())
+                                      Else
+                                          valve.PowerOn()
+                                      End If
+                                  End Sub)
+
+            form.ConfigureCommandValve()
+
+            powerOff.Wait()
+            Assert.True(messageShown)
+            Assert.Equal("CONFIGURE", form.Configure_Button.Text)
+        End Using
+    End Sub
 End Class
