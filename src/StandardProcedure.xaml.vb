@@ -34,6 +34,7 @@ Public Class StandardProcedure
         fullUploadScript = elem.Attribute("FullUploadScript")?.Value
         bootloaderFile = elem.Attribute("BootloaderFile")?.Value
         applicationFile = elem.Attribute("MainAppFile")?.Value
+        automatedTestingDll = elem.Attribute("AutomatedTestingDll")?.Value
     End Sub
 
     Private Sub UpdateSN()
@@ -43,27 +44,28 @@ Public Class StandardProcedure
         If (UInt32.TryParse(lotNum.Text, newsn)) Then
             If (deviceInfo IsNot Nothing) Then
                 Try
-                    Dim prt = DeviceScanner.OpenPort(deviceInfo)
-                    prt.WriteLine($"setsn {newsn}")
-                    prt.ReadLine() ' Discard the \r\n> message
+                    Using prt = DeviceScanner.OpenPort(deviceInfo)
+                        prt.WriteLine($"setsn {newsn}")
+                        prt.ReadLine() ' Discard the \r\n> message
 
-                    ' Reading the serial number back means a write that did not take shows up as a
-                    ' mismatch instead of a success.
-                    prt.WriteLine("sn")
-                    Dim actsn As UInt32
-                    Dim readStr As String = prt.ReadLine()
-                    prt.Close()
-                    If (UInt32.TryParse(readStr, actsn)) Then
-                        If (actsn = newsn) Then
-                            MsgBox("Your device was successfully configured.")
+                        ' Reading the serial number back means a write that did not take shows up as a
+                        ' mismatch instead of a success.
+                        prt.WriteLine("sn")
+                        Dim actsn As UInt32
+                        Dim readStr As String = prt.ReadLine()
+                        prt.Close()
+                        If (UInt32.TryParse(readStr, actsn)) Then
+                            If (actsn = newsn) Then
+                                MsgBox("Your device was successfully configured.")
+                            Else
+                                MsgBox($"Your device was not configured properly. Expected serial number to be {newsn} but recieved {actsn}.")
+                            End If
                         Else
-                            MsgBox($"Your device was not configured properly. Expected serial number to be {newsn} but recieved {actsn}.")
+                            MsgBox($"Your device was not configured properly. Expected serial number to be {newsn} but recieved {readStr}.")
                         End If
-                    Else
-                        MsgBox($"Your device was not configured properly. Expected serial number to be {newsn} but recieved {readStr}.")
-                    End If
+                    End Using
                 Catch e As Exception
-                    MsgBox("Device is not connected. Please scan your computer and try again.")
+                    MsgBox($"The serial number could not be programmed: {e.Message}")
                 End Try
             Else
                 MsgBox("Device is not connected. Please scan your computer and try again.")
@@ -122,7 +124,7 @@ Public Class StandardProcedure
         IsEnabled = False
 
         ' Exit code 0 counts as success; any other value is a failure.
-        If (Await ProgramExecutionManager.RunScriptApplicationAsync(bootloaderScript, scriptArgs, "") = 0) Then
+        If (Await ProgramExecutionManager.RunScriptApplicationAsync(fullUploadScript, scriptArgs, "") = 0) Then
             Console.WriteLine("Successfully uploaded the bootloader and application.")
             ' Waits 200 ms before rescanning so the device has time to reappear.
             Await Task.Delay(200)
@@ -132,8 +134,8 @@ Public Class StandardProcedure
             If (deviceInfo Is Nothing) Then
                 Console.WriteLine($"Failed to find {deviceName} after uploading the software!!!")
                 MsgBox("Failed to complete the operation. See logs for details.", MsgBoxStyle.Critical)
-                IsEnabled = True
             End If
+            IsEnabled = True
         Else
             Console.WriteLine("Failed uploading the bootloader.")
             MsgBox("Failed to complete the operation. See logs for details.", MsgBoxStyle.Critical)
@@ -153,7 +155,7 @@ Public Class StandardProcedure
 
         IsEnabled = False
 
-        If (Await ProgramExecutionManager.RunScriptApplicationAsync(fullUploadScript, scriptArgs, "") = 0) Then
+        If (Await ProgramExecutionManager.RunScriptApplicationAsync(bootloaderScript, scriptArgs, "") = 0) Then
             Console.WriteLine("Successfully uploaded the application.")
         Else
             Console.WriteLine("Failed uploading the bootloader.")
@@ -166,9 +168,9 @@ Public Class StandardProcedure
 
     Private Async Sub RunTests()
 
-        ' The doubled quotes keep the path, which contains spaces, together as a single argument
-        ' to dotnet test.
-        Dim dllpath = """C:\Users\techuser.LAB\Desktop\Capacitance Manometer\Capacitance Manometer 20210702\CapMan Tests\CapMan Tests\bin\Release\CapMan Tests.dll"""
+        ' The doubled quotes keep the device type's test assembly, whose path may contain spaces,
+        ' together as a single argument to dotnet test.
+        Dim dllpath = $"""{automatedTestingDll}"""
         ' The result depends only on the exit code of dotnet test.
         If (Await ProgramExecutionManager.StartApplicationAsync("dotnet", $"test {dllpath}") = 0) Then
             MsgBox("Your device passed all automated tests!")
