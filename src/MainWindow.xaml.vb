@@ -129,11 +129,13 @@ Class MainWindow
             Dim tempFilePath As String = Path.GetTempFileName
             Dim fs As New FileStream(tempFilePath, FileMode.Create)
             ' Check to make sure the user isn't accidentally downgrading
-            If selDevice.Version > firmwareVersion Then
+            If IsNewer(selDevice.Version, firmwareVersion) Then
                 Dim result As MsgBoxResult = MsgBox(String.Format("The version you are updating to is a downgrade from the current version of {0}, {1}. Are you sure you want to downgrade to version {2}?", deviceName, selDevice.Version, firmwareVersion), MsgBoxStyle.OkCancel Or MsgBoxStyle.Question, "Downgrading Version")
                 If result <> MsgBoxResult.Ok Then
                     Console.WriteLine("Aborted update.")
                     Console.WriteLine("************************************************")
+                    fs.Close()
+                    File.Delete(tempFilePath)
                     Me.IsEnabled = True
                     Return
                 End If
@@ -202,6 +204,16 @@ Class MainWindow
         Return False
     End Function
 
+    ' Compares versions such as 10.0.0 and 9.5.0 number by number; versions that are not numbers
+    ' compare as text.
+    Private Shared Function IsNewer(first As String, second As String) As Boolean
+        Dim firstNumbers As Version = Nothing, secondNumbers As Version = Nothing
+        If Version.TryParse(first, firstNumbers) AndAlso Version.TryParse(second, secondNumbers) Then
+            Return firstNumbers > secondNumbers
+        End If
+        Return first > second
+    End Function
+
     ' Collects version information for the selected device asynchronously
     Public Async Sub CollectVersionData() Handles selectDevice.SelectionChanged
         If selectDevice.SelectedItem Is Nothing Then
@@ -241,7 +253,7 @@ Class MainWindow
 
         If versions.Count > 0 Then
             Dim firmwareRecord = DirectCast(selectDevice.SelectedItem, DeviceInformation)
-            If versions(0) > firmwareRecord.Version Then
+            If IsNewer(versions(0), firmwareRecord.Version) Then
                 selectVersion.SelectedItem = versions(0)
                 Dim patchNotes As String() = {}
                 Try
