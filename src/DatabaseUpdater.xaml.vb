@@ -198,7 +198,13 @@ Public Class DatabaseUpdater
 
             EditRow.Item("Notes") = editedNotes
             ' Sends the modified row as an UPDATE.
-            da.Update(dt)
+            Try
+                da.Update(dt)
+            Catch ex As Exception
+                ' The grid goes back to the notes that are saved.
+                dt.RejectChanges()
+                MsgBox("Update failed with message: " & ex.Message, MsgBoxStyle.Critical)
+            End Try
         Else
             Dim SelectedDevice As SelectedDeviceMV = SelectDeviceField.SelectedItem
             Dim Version As String = VersionField.Text
@@ -206,6 +212,8 @@ Public Class DatabaseUpdater
 
             ' An empty listing makes the check below try to create the device folder.
             Dim dirList As List(Of String) = Await LoadFTPFolder(RemoteTarget)
+            ' Set while the uploaded file has no saved row; such a file is deleted again below.
+            Dim unsavedUpload As Boolean = False
 
             Try
                 If Not dirList.Contains(SelectedDevice.FriendlyName) Then
@@ -217,7 +225,7 @@ Public Class DatabaseUpdater
                 ' Upload happens before the insert, so a failed upload leaves no database row.
                 ' AddFileFTPRequest closes the stream it is given.
                 If Await AddFileFTPRequest(firmwareSelect.OpenFile, SelectedDevice.FriendlyName, Version & ".hex") Then
-
+                    unsavedUpload = True
                     Dim row As DataRow
 
                     row = dt.NewRow
@@ -230,14 +238,21 @@ Public Class DatabaseUpdater
                     dt.Rows.Add(row)
 
                     da.Update(dt)
+                    unsavedUpload = False
                     ' Inputs are cleared only after a successful save, so a failed attempt keeps
                     ' them.
                     ResetClick()
                 End If
             Catch ex As Exception
-                ' Failures reach only the console; the window shows nothing.
                 Console.WriteLine("Update failed with message: " & ex.Message)
+                MsgBox("Update failed with message: " & ex.Message, MsgBoxStyle.Critical)
+                ' A row that was not saved leaves the grid.
+                dt.RejectChanges()
             End Try
+
+            If unsavedUpload Then
+                Await DeleteFileFTPRequest(SelectedDevice.FriendlyName, Version & ".hex")
+            End If
         End If
     End Sub
 
@@ -308,18 +323,19 @@ Public Class DatabaseUpdater
         ' Copies in 1024-byte chunks. For example, a 2500-byte file is written as 1024, 1024 and
         ' 452 bytes.
         Dim bytes = New Byte(1023) {}
-        Dim requestStream As Stream = request.GetRequestStream
-        Dim numBytes = fileStream.Read(bytes, 0, 1024)
+        ' Both streams are closed also when opening the request stream or a write fails. The request
+        ' stream must be closed before asking for the response, or the upload does not complete.
+        Using fileStream
+            Using requestStream As Stream = request.GetRequestStream
+                Dim numBytes = fileStream.Read(bytes, 0, 1024)
 
-        While numBytes <> 0
-            requestStream.Write(bytes, 0, numBytes)
-            numBytes = fileStream.Read(bytes, 0, 1024)
+                While numBytes <> 0
+                    requestStream.Write(bytes, 0, numBytes)
+                    numBytes = fileStream.Read(bytes, 0, 1024)
 
-        End While
-        fileStream.Close()
-        ' The request stream must be closed before asking for the response, or the upload does not
-        ' complete.
-        requestStream.Close()
+                End While
+            End Using
+        End Using
 
         Try
             Using response As FtpWebResponse = Await request.GetResponseAsync
@@ -366,18 +382,26 @@ Public Class DatabaseUpdater
             Dim friendlyName As String = EditRow.Item("FriendlyName").ToString
             Dim fileName As String = EditRow.Item("Version").ToString & ".hex"
 
-            ' The server file goes first; the database row is removed only if that delete
-            ' succeeds.
-            If Await DeleteFileFTPRequest(friendlyName, fileName) Then
-                Console.WriteLine(String.Format("Successfully deleted the file from the file server."))
+            ' The database row goes first; the server file is removed only if that delete
+            ' succeeds, so no row is left pointing at a deleted file.
+            Try
                 ' Marks the row Deleted; the following Update issues the DELETE and drops the row
                 ' from dt.
                 EditRow.Delete()
                 da.Update(dt)
-                EditRow = Nothing
+            Catch ex As Exception
+                ' The row stays, in the grid as in the database.
+                dt.RejectChanges()
+                MsgBox("Delete failed with message: " & ex.Message, MsgBoxStyle.Critical)
+                Return
+            End Try
 
-                ResetClick()
+            If Await DeleteFileFTPRequest(friendlyName, fileName) Then
+                Console.WriteLine(String.Format("Successfully deleted the file from the file server."))
             End If
+            EditRow = Nothing
+
+            ResetClick()
         End If
     End Sub
 End Class
