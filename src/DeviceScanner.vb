@@ -79,7 +79,7 @@ Module DeviceScanner
                         data = SPort.ReadLine().TrimEnd
                         ' The first match is kept, so a reply "FW 2.10.3" becomes "2.10.3". A
                         ' reply with no match is stored as "0.0.0".
-                        Dim pattern = "\d{1,2}.\d{1,2}.\d{1,2}"
+                        Dim pattern = "\d{1,2}\.\d{1,2}\.\d{1,2}"
 
                         If Not Regex.IsMatch(data, pattern) Then
                             data = "0.0.0"

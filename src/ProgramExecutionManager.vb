@@ -57,6 +57,8 @@ Module ProgramExecutionManager
             MsgBox(message)
             ' -1 means the process failed to start, not an exit code from it.
             Return -1
+        Finally
+            tProcess.Dispose()
         End Try
     End Function
 

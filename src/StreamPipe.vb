@@ -20,6 +20,8 @@ Public Class StreamPipe
 
     Public Sub Connect()
         cancellationToken = New CancellationTokenSource()
+        ' The worker keeps its own token, since Disconnect drops the source while a read may still block.
+        Dim token = cancellationToken.Token
 
         worker = Task.Run(Sub()
                               ' Read blocks until data arrives or the stream ends, so cancellation
@@ -27,7 +29,7 @@ Public Class StreamPipe
                               Dim buffer As Char() = New Char(BufferSize - 1) {}
                               Dim length As Integer
 
-                              While Not cancellationToken.IsCancellationRequested
+                              While Not token.IsCancellationRequested
                                   Thread.Sleep(0)
                                   length = Source.Read(buffer, 0, BufferSize)
 
