@@ -77,9 +77,9 @@ Class MainWindow
 
     ' Handle clicking the "Firmware Update" button on the main window.
     Private Sub OnFirmwareUpdaterPushed()
-        Dim databseForm As New DatabaseUpdater With {.Owner = Me}
-        databseForm.Show()
-        databseForm.Focus()
+        Dim databaseForm As New DatabaseUpdater With {.Owner = Me}
+        databaseForm.Show()
+        databaseForm.Focus()
     End Sub
 
     ' Searches for devices and updates the GUI accordingly.
