@@ -34,8 +34,6 @@ Public Class CommandValveForm
     Public Function ConnectToValve()
         myPorts = SerialPort.GetPortNames()
 
-        Dim numPorts = myPorts.Length
-
         ' look through all the serial ports until we find a working one.
         For Each myPort In myPorts
             Try

@@ -309,10 +309,6 @@ Public Class DatabaseUpdater
     End Function
 
     Private Async Function AddFileFTPRequest(fileStream As FileStream, folderName As String, filename As String) As Task(Of Boolean)
-        Dim readBackWriter As FtpWebRequest = WebRequest.Create(String.Format("{0}{1}", RemoteTarget, folderName, filename))
-        readBackWriter.Credentials = netCredentials
-        readBackWriter.KeepAlive = True
-
         Dim request As FtpWebRequest = WebRequest.Create(String.Format("{0}{1}/{2}", RemoteTarget, folderName, filename))
         request.Credentials = netCredentials
         request.KeepAlive = False
@@ -327,11 +323,11 @@ Public Class DatabaseUpdater
         ' stream must be closed before asking for the response, or the upload does not complete.
         Using fileStream
             Using requestStream As Stream = request.GetRequestStream
-                Dim numBytes = fileStream.Read(bytes, 0, 1024)
+                Dim numBytes = fileStream.Read(bytes, 0, bytes.Length)
 
                 While numBytes <> 0
                     requestStream.Write(bytes, 0, numBytes)
-                    numBytes = fileStream.Read(bytes, 0, 1024)
+                    numBytes = fileStream.Read(bytes, 0, bytes.Length)
 
                 End While
             End Using

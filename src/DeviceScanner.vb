@@ -17,7 +17,7 @@ Module DeviceScanner
     Sub LoadSettings(filename As String)
         Dim xdoc = XDocument.Load(filename)
 
-        For Each node In xdoc.Document.Root.Elements
+        For Each node In xdoc.Root.Elements
             Dim xser As New Serialization.XmlSerializer(GetType(DeviceMetadata))
             Dim newDevice As DeviceMetadata
 

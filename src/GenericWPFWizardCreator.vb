@@ -9,7 +9,7 @@ Friend Class GenericWPFWizardCreator(Of T As {New, Window, IWizard})
     ''' </summary>
     Public Overridable Function CreateNew(wizardArgs As Object, parent As Window) As Object Implements IWizardCreator.CreateNew
         Dim newWiz As New T
-        DirectCast(newWiz, IWizard).InitializeWizard(wizardArgs)
+        newWiz.InitializeWizard(wizardArgs)
         newWiz.Owner = parent
         newWiz.Show()
         newWiz.Focus()

@@ -1,6 +1,5 @@
 Imports System.Windows
 Imports System.Windows.Forms
-Imports System.Windows.Interop
 
 Friend Class GenericWindowsFormsCreator(Of T As {New, Form, IWizard})
     Implements IWizardCreator
@@ -10,9 +9,8 @@ Friend Class GenericWindowsFormsCreator(Of T As {New, Form, IWizard})
     ''' owner is set, so the form stays open when parent closes.
     ''' </summary>
     Function CreateNew(wizardArgs As Object, parent As Window) As Object Implements IWizardCreator.CreateNew
-        Dim newWiz As Form = New T
-        Dim f As New WindowInteropHelper(parent)
-        DirectCast(newWiz, IWizard).InitializeWizard(wizardArgs)
+        Dim newWiz As New T
+        newWiz.InitializeWizard(wizardArgs)
         newWiz.Show()
         newWiz.BringToFront()
         newWiz.Focus()

@@ -42,15 +42,14 @@ Module ProgramExecutionManager
 
             ' The blocking wait runs off the caller's thread. The pipes are disconnected only
             ' after exit so each can do a last read of remaining output.
-            Dim result = Await Task.Run(Function()
-                                            tProcess.WaitForExit()
+            Return Await Task.Run(Function()
+                                      tProcess.WaitForExit()
 
-                                            outputPipe.Disconnect()
-                                            errorPipe.Disconnect()
+                                      outputPipe.Disconnect()
+                                      errorPipe.Disconnect()
 
-                                            Return tProcess.ExitCode
-                                        End Function)
-            Return result
+                                      Return tProcess.ExitCode
+                                  End Function)
         Catch ex As Exception
             Dim message = $"Failed to start process due to {ex.Message}"
             Console.WriteLine(message)
@@ -67,8 +66,7 @@ Module ProgramExecutionManager
         Dim tArgs As New ProcessStartInfo()
         tArgs.FileName = applicationFile
         tArgs.Arguments = args
-        Dim result = Await StartApplication(tArgs)
-        Return result
+        Return Await StartApplication(tArgs)
     End Function
     Async Function RunScriptApplicationAsync(applicationFile As String, environmentVariables As Dictionary(Of String, String), Optional args As String = "") As Task(Of Integer)
         Dim tProcessArgs As New ProcessStartInfo()
@@ -84,8 +82,7 @@ Module ProgramExecutionManager
 
         tProcessArgs.Arguments = args
 
-        Dim result = Await StartApplication(tProcessArgs)
-        Return result
+        Return Await StartApplication(tProcessArgs)
     End Function
 
 End Module
