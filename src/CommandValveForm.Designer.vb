@@ -27,7 +27,7 @@ Partial Class CommandValveForm
         Me.Upload_Button = New System.Windows.Forms.Button()
         Me.Label1 = New System.Windows.Forms.Label()
         Me.Label2 = New System.Windows.Forms.Label()
-        Me.TextBox1 = New System.Windows.Forms.TextBox()
+        Me.LotNumber_TextBox = New System.Windows.Forms.TextBox()
         Me.PNumber_TextBox = New System.Windows.Forms.TextBox()
         Me.Label4 = New System.Windows.Forms.Label()
         Me.Label5 = New System.Windows.Forms.Label()
@@ -36,12 +36,12 @@ Partial Class CommandValveForm
         Me.Configure_Button = New System.Windows.Forms.Button()
         Me.SerialPort1 = New System.IO.Ports.SerialPort(Me.components)
         Me.Label3 = New System.Windows.Forms.Label()
-        Me.Label7 = New System.Windows.Forms.Label()
+        Me.ConfiguredSN_Label = New System.Windows.Forms.Label()
         Me.Label9 = New System.Windows.Forms.Label()
-        Me.Label11 = New System.Windows.Forms.Label()
+        Me.ConfiguredPN_Label = New System.Windows.Forms.Label()
         Me.Label10 = New System.Windows.Forms.Label()
-        Me.Label12 = New System.Windows.Forms.Label()
-        Me.ComboBox1 = New System.Windows.Forms.ComboBox()
+        Me.ValvePort_Label = New System.Windows.Forms.Label()
+        Me.ValveType_ComboBox = New System.Windows.Forms.ComboBox()
         Me.Label14 = New System.Windows.Forms.Label()
         Me.Label15 = New System.Windows.Forms.Label()
         Me.Verify_Button = New System.Windows.Forms.Button()
@@ -87,12 +87,12 @@ Partial Class CommandValveForm
         Me.Label2.Text = "- Connect programmer to PCB." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "- Connect USB cable to PCB." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "- Co" &
     "nnect power to PCB." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & " " & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10)
         '
-        'TextBox1
+        'LotNumber_TextBox
         '
-        Me.TextBox1.Location = New System.Drawing.Point(121, 326)
-        Me.TextBox1.Name = "TextBox1"
-        Me.TextBox1.Size = New System.Drawing.Size(160, 20)
-        Me.TextBox1.TabIndex = 4
+        Me.LotNumber_TextBox.Location = New System.Drawing.Point(121, 326)
+        Me.LotNumber_TextBox.Name = "LotNumber_TextBox"
+        Me.LotNumber_TextBox.Size = New System.Drawing.Size(160, 20)
+        Me.LotNumber_TextBox.TabIndex = 4
         '
         'PNumber_TextBox
         '
@@ -163,15 +163,15 @@ Partial Class CommandValveForm
         Me.Label3.Size = New System.Drawing.Size(0, 14)
         Me.Label3.TabIndex = 12
         '
-        'Label7
+        'ConfiguredSN_Label
         '
-        Me.Label7.AutoSize = True
-        Me.Label7.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label7.Location = New System.Drawing.Point(9, 458)
-        Me.Label7.Name = "Label7"
-        Me.Label7.Size = New System.Drawing.Size(105, 14)
-        Me.Label7.TabIndex = 13
-        Me.Label7.Text = "Not Configured"
+        Me.ConfiguredSN_Label.AutoSize = True
+        Me.ConfiguredSN_Label.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ConfiguredSN_Label.Location = New System.Drawing.Point(9, 458)
+        Me.ConfiguredSN_Label.Name = "ConfiguredSN_Label"
+        Me.ConfiguredSN_Label.Size = New System.Drawing.Size(105, 14)
+        Me.ConfiguredSN_Label.TabIndex = 13
+        Me.ConfiguredSN_Label.Text = "Not Configured"
         '
         'Label9
         '
@@ -182,15 +182,15 @@ Partial Class CommandValveForm
         Me.Label9.Size = New System.Drawing.Size(0, 14)
         Me.Label9.TabIndex = 14
         '
-        'Label11
+        'ConfiguredPN_Label
         '
-        Me.Label11.AutoSize = True
-        Me.Label11.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label11.Location = New System.Drawing.Point(9, 487)
-        Me.Label11.Name = "Label11"
-        Me.Label11.Size = New System.Drawing.Size(105, 14)
-        Me.Label11.TabIndex = 16
-        Me.Label11.Text = "Not Configured"
+        Me.ConfiguredPN_Label.AutoSize = True
+        Me.ConfiguredPN_Label.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ConfiguredPN_Label.Location = New System.Drawing.Point(9, 487)
+        Me.ConfiguredPN_Label.Name = "ConfiguredPN_Label"
+        Me.ConfiguredPN_Label.Size = New System.Drawing.Size(105, 14)
+        Me.ConfiguredPN_Label.TabIndex = 16
+        Me.ConfiguredPN_Label.Text = "Not Configured"
         '
         'Label10
         '
@@ -202,26 +202,26 @@ Partial Class CommandValveForm
         Me.Label10.TabIndex = 17
         Me.Label10.Text = "Command Valve:"
         '
-        'Label12
+        'ValvePort_Label
         '
-        Me.Label12.AutoSize = True
-        Me.Label12.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label12.Location = New System.Drawing.Point(118, 304)
-        Me.Label12.Name = "Label12"
-        Me.Label12.Size = New System.Drawing.Size(98, 14)
-        Me.Label12.TabIndex = 18
-        Me.Label12.Text = "Not Connected"
+        Me.ValvePort_Label.AutoSize = True
+        Me.ValvePort_Label.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ValvePort_Label.Location = New System.Drawing.Point(118, 304)
+        Me.ValvePort_Label.Name = "ValvePort_Label"
+        Me.ValvePort_Label.Size = New System.Drawing.Size(98, 14)
+        Me.ValvePort_Label.TabIndex = 18
+        Me.ValvePort_Label.Text = "Not Connected"
         '
-        'ComboBox1
+        'ValveType_ComboBox
         '
-        Me.ComboBox1.DisplayMember = "P-Number"
-        Me.ComboBox1.FormattingEnabled = True
-        Me.ComboBox1.Items.AddRange(New Object() {"KF-16 Viton", "KF-25 Viton", "KF-40 Viton", "KF-50 Viton", "CF 1.33 Viton", "CF 2.125 Viton", "CF 2.75 Viton", "CF 3.375 Viton", "KF-16 Kalrez", "KF-25 Kalrez", "KF-40 Kalrez", "KF-50 Kalrez", "CF 1.33 Kalrez", "CF 2.125 Kalrez", "CF 2.75 Kalrez", "CF 3.375 Kalrez"})
-        Me.ComboBox1.Location = New System.Drawing.Point(121, 352)
-        Me.ComboBox1.Name = "ComboBox1"
-        Me.ComboBox1.Size = New System.Drawing.Size(160, 21)
-        Me.ComboBox1.TabIndex = 21
-        Me.ComboBox1.ValueMember = "P-Number"
+        Me.ValveType_ComboBox.DisplayMember = "P-Number"
+        Me.ValveType_ComboBox.FormattingEnabled = True
+        Me.ValveType_ComboBox.Items.AddRange(New Object() {"KF-16 Viton", "KF-25 Viton", "KF-40 Viton", "KF-50 Viton", "CF 1.33 Viton", "CF 2.125 Viton", "CF 2.75 Viton", "CF 3.375 Viton", "KF-16 Kalrez", "KF-25 Kalrez", "KF-40 Kalrez", "KF-50 Kalrez", "CF 1.33 Kalrez", "CF 2.125 Kalrez", "CF 2.75 Kalrez", "CF 3.375 Kalrez"})
+        Me.ValveType_ComboBox.Location = New System.Drawing.Point(121, 352)
+        Me.ValveType_ComboBox.Name = "ValveType_ComboBox"
+        Me.ValveType_ComboBox.Size = New System.Drawing.Size(160, 21)
+        Me.ValveType_ComboBox.TabIndex = 21
+        Me.ValveType_ComboBox.ValueMember = "P-Number"
         '
         'Label14
         '
@@ -345,12 +345,12 @@ Partial Class CommandValveForm
         Me.Controls.Add(Me.Verify_Button)
         Me.Controls.Add(Me.Label15)
         Me.Controls.Add(Me.Label14)
-        Me.Controls.Add(Me.ComboBox1)
-        Me.Controls.Add(Me.Label12)
+        Me.Controls.Add(Me.ValveType_ComboBox)
+        Me.Controls.Add(Me.ValvePort_Label)
         Me.Controls.Add(Me.Label10)
-        Me.Controls.Add(Me.Label11)
+        Me.Controls.Add(Me.ConfiguredPN_Label)
         Me.Controls.Add(Me.Label9)
-        Me.Controls.Add(Me.Label7)
+        Me.Controls.Add(Me.ConfiguredSN_Label)
         Me.Controls.Add(Me.Label3)
         Me.Controls.Add(Me.Configure_Button)
         Me.Controls.Add(Me.Label8)
@@ -358,7 +358,7 @@ Partial Class CommandValveForm
         Me.Controls.Add(Me.Label5)
         Me.Controls.Add(Me.Label4)
         Me.Controls.Add(Me.PNumber_TextBox)
-        Me.Controls.Add(Me.TextBox1)
+        Me.Controls.Add(Me.LotNumber_TextBox)
         Me.Controls.Add(Me.Label2)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.Upload_Button)
@@ -373,7 +373,7 @@ Partial Class CommandValveForm
     Friend WithEvents Upload_Button As Button
     Friend WithEvents Label1 As Label
     Friend WithEvents Label2 As Label
-    Friend WithEvents TextBox1 As TextBox
+    Friend WithEvents LotNumber_TextBox As TextBox
     Friend WithEvents PNumber_TextBox As TextBox
     Friend WithEvents Label4 As Label
     Friend WithEvents Label5 As Label
@@ -381,13 +381,13 @@ Partial Class CommandValveForm
     Friend WithEvents Label8 As Label
     Friend WithEvents Configure_Button As Button
     Friend WithEvents Label3 As Label
-    Friend WithEvents Label7 As Label
+    Friend WithEvents ConfiguredSN_Label As Label
     Friend WithEvents Label9 As Label
-    Friend WithEvents Label11 As Label
+    Friend WithEvents ConfiguredPN_Label As Label
     Friend WithEvents Label10 As Label
-    Friend WithEvents Label12 As Label
+    Friend WithEvents ValvePort_Label As Label
     Public WithEvents SerialPort1 As IO.Ports.SerialPort
-    Friend WithEvents ComboBox1 As ComboBox
+    Friend WithEvents ValveType_ComboBox As ComboBox
     Friend WithEvents Label14 As Label
     Friend WithEvents Label15 As Label
     Friend WithEvents Verify_Button As Button

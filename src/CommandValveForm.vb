@@ -51,7 +51,7 @@ Public Class CommandValveForm
                     ' Returns with the port still open on the first port that answers, so callers
                     ' must close it.
                     CommandValvePort = myPort
-                    Label12.Text = "Connected on " & CommandValvePort
+                    ValvePort_Label.Text = "Connected on " & CommandValvePort
                     ValveConnected = True
                     Return True
                 End If
@@ -70,7 +70,7 @@ Public Class CommandValveForm
         End If
         'we have a valve
 
-        Dim manufDate = "c-sn " & TextBox1.Text & vbCr
+        Dim manufDate = "c-sn " & LotNumber_TextBox.Text & vbCr
         Dim projID = "config-pn " & PNumber_TextBox.Text & vbCr
 
         SerialPort1.Write(manufDate)
@@ -113,10 +113,10 @@ Public Class CommandValveForm
         ' Reads come back in the order the commands were written, one line per command.
         Try
             SerialPort1.Write("sn" & vbCr)
-            Label7.Text = SerialPort1.ReadLine()
+            ConfiguredSN_Label.Text = SerialPort1.ReadLine()
 
             SerialPort1.Write("pn" & vbCr)
-            Label11.Text = SerialPort1.ReadLine()
+            ConfiguredPN_Label.Text = SerialPort1.ReadLine()
         Catch ex As TimeoutException
             MsgBox("The valve did not answer. Please configure it again.")
             Exit Sub
@@ -175,23 +175,23 @@ Public Class CommandValveForm
 
     End Sub
 
-    Private Sub ComboBox1_SelectedValueChanged(sender As Object, e As EventArgs) Handles ComboBox1.SelectedValueChanged
+    Private Sub ValveType_ComboBox_SelectedValueChanged(sender As Object, e As EventArgs) Handles ValveType_ComboBox.SelectedValueChanged
         Dim pnum As String
-        If (ComboBox1.SelectedItem = "KF-16 Viton") Then
+        If (ValveType_ComboBox.SelectedItem = "KF-16 Viton") Then
             pnum = "390"
-        ElseIf (ComboBox1.SelectedItem = "KF-25 Viton") Then
+        ElseIf (ValveType_ComboBox.SelectedItem = "KF-25 Viton") Then
             pnum = "389"
-        ElseIf (ComboBox1.SelectedItem = "KF-40 Viton") Then
+        ElseIf (ValveType_ComboBox.SelectedItem = "KF-40 Viton") Then
             pnum = "388"
-        ElseIf (ComboBox1.SelectedItem = "KF-50 Viton") Then
+        ElseIf (ValveType_ComboBox.SelectedItem = "KF-50 Viton") Then
             pnum = "185"
-        ElseIf (ComboBox1.SelectedItem = "CF 1.33 Viton") Then
+        ElseIf (ValveType_ComboBox.SelectedItem = "CF 1.33 Viton") Then
             pnum = "517"
-        ElseIf (ComboBox1.SelectedItem = "CF 2.125 Viton") Then
+        ElseIf (ValveType_ComboBox.SelectedItem = "CF 2.125 Viton") Then
             pnum = "436"
-        ElseIf (ComboBox1.SelectedItem = "CF 2.75 Viton") Then
+        ElseIf (ValveType_ComboBox.SelectedItem = "CF 2.75 Viton") Then
             pnum = "437"
-        ElseIf (ComboBox1.SelectedItem = "CF 3.375 Viton") Then
+        ElseIf (ValveType_ComboBox.SelectedItem = "CF 3.375 Viton") Then
             pnum = "438"
         Else
             ' Kalrez types and no selection leave the P number blank, so it must be typed in by

@@ -9,15 +9,15 @@ Public Class CommandValveFormTests
     <Fact>
     Public Sub ValveTypeSetsThePNumberOfVitonTypesOnly()
         Using form As New CommandValveForm
-            For Each valveType As String In form.ComboBox1.Items
-                form.ComboBox1.SelectedItem = valveType
+            For Each valveType As String In form.ValveType_ComboBox.Items
+                form.ValveType_ComboBox.SelectedItem = valveType
                 If valveType.EndsWith("Viton") Then
                     Assert.Matches("^\d+$", form.PNumber_TextBox.Text)
                 Else
                     Assert.Equal("", form.PNumber_TextBox.Text)
                 End If
             Next
-            form.ComboBox1.SelectedItem = "KF-40 Viton"
+            form.ValveType_ComboBox.SelectedItem = "KF-40 Viton"
             Assert.Equal("388", form.PNumber_TextBox.Text)
         End Using
     End Sub
@@ -27,8 +27,8 @@ Public Class CommandValveFormTests
         Using valve As New StandInDevice("/dev/ttyUSB0", "CYNOLOR VALVE", "3.1.4"),
               form As New CommandValveForm
             form.Show()
-            form.TextBox1.Text = "L20261216"
-            form.ComboBox1.SelectedItem = "KF-25 Viton"
+            form.LotNumber_TextBox.Text = "L20261216"
+            form.ValveType_ComboBox.SelectedItem = "KF-25 Viton"
             ' Does what the operator does on the form's prompts, a moment after each: takes the
             ' valve's power away, then gives it back.
             Dim powerCycle = Task.Run(Sub()
@@ -42,9 +42,9 @@ Public Class CommandValveFormTests
             form.ConfigureCommandValve()
 
             Assert.True(powerCycle.IsCompleted)
-            Assert.Equal({"L20261216", "389"}, {form.Label7.Text, form.Label11.Text})
+            Assert.Equal({"L20261216", "389"}, {form.ConfiguredSN_Label.Text, form.ConfiguredPN_Label.Text})
             Assert.Equal({"L20261216", "389", "3.1.4"}, {form.SN_TextBox.Text, form.PN_TextBox.Text, form.Firmware_TextBox.Text})
-            Assert.Equal("Connected on /dev/ttyUSB0", form.Label12.Text)
+            Assert.Equal("Connected on /dev/ttyUSB0", form.ValvePort_Label.Text)
         End Using
     End Sub
 
